@@ -154,7 +154,8 @@ namespace VelleDex
 			{
 				decValue *= -1; 	// Turn a Negative Number
 			}
-			strValue = decValue.ToString("F");
+			// Plain ToString keeps every decimal, so "7.5%" gives 0.075 rather than 0.08.
+			strValue = decValue.ToString();
 			return strValue;
 		}
 
@@ -238,7 +239,7 @@ namespace VelleDex
 			get
 			{
 				// Returns "OK" only for one exact stored value, otherwise null.
-				if ( m_Author == "Jordan Keller" ) 
+				if ( m_Author == "Jordan Sample" ) 
 				{
 					return "OK";
 				}

@@ -44,7 +44,8 @@ namespace VelleDex
         private int GetPayments()
         {
             // Number of payments from the duration type: 0 multiplies payments per year by years,
-            // and 2 takes NumYearofLoan as the count itself. Any other type gives 0.
+            // 1 is a term in months, and 2 takes NumYearofLoan as the count itself. Any other type
+            // gives 0.
             int m_Payments = 0;
             switch (DurationType)
             {
@@ -52,16 +53,9 @@ namespace VelleDex
                     m_Payments = (int)(NumPaymentperYear * NumYearofLoan);
                     break;
                 case 1:
-                    int temp;
-                    if ((((NumPaymentperYear * NumYearofLoan) / 12) + ((NumPaymentperYear * NumYearofLoan) % 12)) <= 0)
-                    {
-                        temp = 0;
-                    }
-                    else
-                    {
-                        temp = 1;
-                    }
-                    m_Payments = temp;
+                    // A term in months: payments per year times months / 12, a part payment
+                    // counting as one.
+                    m_Payments = (int)((NumPaymentperYear * NumYearofLoan + 11) / 12);
                     break;
                 case 2:
                     m_Payments = (int)NumYearofLoan;
