@@ -275,7 +275,7 @@ Regular_Cancel:
 		r_Data(15) = Me.m_formballoon.tmp_Balloon_Amortization.PrepareBy()
 		r_Data(16) = Me.m_formballoon.tmp_Balloon_Amortization.PrincipalAmount()
 		r_Data(17) = Me.m_formballoon.tmp_Balloon_Amortization.Regular_Payment()
-		r_Data(18) = Me.m_formballoon.tmp_Balloon_Amortization.MaxPayments()
+		r_Data(18) = Me.m_formballoon.tmp_Balloon_Amortization.MaxPayments
 		t_Balloon.Rows.Add(r_Data)
 
 		m_DataSet.Tables.Add(t_Balloon)

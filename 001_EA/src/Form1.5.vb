@@ -56,7 +56,7 @@ Partial Public Class Form1
 			End If
 			' Version is reused to hold the Author value, which must also match exactly.
 			Version = ds.Tables("Globe").Rows(0)("Author")
-			If Version <> "Alex Example" Then
+			If Version <> "Alex Morgan" Then
 				MessageBox.Show("File Format Error.")
 				GetData = False
 				Exit Function

@@ -781,6 +781,45 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' A pending update that the update service reports is flagged for the next start.
+    ''' </summary>
+    Private Sub SetProductHardUpdateIfExists()
+        If EAKey_ Is Nothing Then
+            EAKey_ = New EasyEA.clsMain
+        End If
+        SetHardUpdateKey(EAKey_.GetProductHardUpdatePath())
+    End Sub
+
+    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
+        Help.ShowHelp(Me, HelpProvider1.HelpNamespace)
+    End Sub
+
+    Private Sub MenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem40.Click
+        OnPDFManual()
+    End Sub
+
+    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+        OnDownloadUpdate()
+    End Sub
+
+    Private Sub mnuTechSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTechSupport.Click
+        OnOpenInternetBrowser(SupportPage)
+    End Sub
+
+    ''' <summary>
+    ''' A preview item is enabled only while its calculator has a schedule; preview needs no
+    ''' activation.
+    ''' </summary>
+    Private Sub MenuItem16_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem16.Popup, MenuItem16.Click
+        MenuItem20.Enabled = Not m_formregular.tmp_Schedule Is Nothing
+        MenuItem21.Enabled = Not m_formballoon.tmp_Schedule Is Nothing
+        MenuItem29.Enabled = Not m_formBiweek.tmp_Schedule Is Nothing
+        MenuItem30.Enabled = Not m_formInterestOnly.tmp_Schedule Is Nothing
+        MenuItem34.Enabled = Not m_formFormVariablePrincipalPayment.tmp_Schedule Is Nothing
+        MenuItem38.Enabled = Not m_formFormExtraPrincipalPayment.tmp_Schedule Is Nothing
+    End Sub
+
+    ''' <summary>
     ''' Print items are re-evaluated each time the menu opens. An item is enabled only when a
     ''' schedule exists and Printb returns True. Preview items are not touched.
     ''' </summary>
@@ -822,7 +861,7 @@ Partial Public Class Form1
     ''' Export items follow the same rule as the print menu: a schedule must exist and Printb must
     ''' return True.
     ''' </summary>
-    Private Sub MenuItem24_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem24.Popup
+    Private Sub MenuItem24_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem24.Popup, MenuItem24.Click
         If m_formregular.tmp_Schedule Is Nothing Then
             MenuItem25.Enabled = False
         Else
