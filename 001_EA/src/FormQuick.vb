@@ -37,9 +37,11 @@ Public Class FormQuick
         btnPreview.Text = "Pre&view"
         btnPreview.TabIndex = 103
         Controls.Add(btnPreview)
-        For Each a_Input As Control In New Control() {cboUnknown, txtPaymentsPerYear, txtPrincipal, txtPrepaid, txtCharges, txtRate, txtTerm, cboDurationType, txtPayment}
-            AddHandler a_Input.TextChanged, AddressOf Input_Changed
+        For Each a_Box As TextBox In New TextBox() {txtPaymentsPerYear, txtPrincipal, txtPrepaid, txtCharges, txtRate, txtTerm, txtPayment}
+            AddHandler a_Box.TextChanged, AddressOf Input_Changed
         Next
+        AddHandler cboUnknown.SelectedIndexChanged, AddressOf Input_Changed
+        AddHandler cboDurationType.SelectedIndexChanged, AddressOf Input_Changed
         ShowFields()
     End Sub
 

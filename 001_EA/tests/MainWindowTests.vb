@@ -167,4 +167,16 @@ Public Class MainWindowTests
         Assert.StartsWith("""1"",""" & New Date(2027, 1, 15).ToShortDateString & """,""$888.49"",""$100.00""", a_Lines(1))
     End Sub
 
+    <Fact>
+    Public Sub TheHelpMenuOpensWhatItsItemsName()
+        Using a_Main As EA.Form1 = StartMainWindow()
+            Dim a_About As String = Nothing
+            Assert.Single(CloseBoxes(Sub() a_Main.MenuItem7.PerformClick()))
+            Assert.EndsWith("EAW.pdf file not found.", CloseBoxes(Sub() a_Main.MenuItem40.PerformClick()).Single)
+            Assert.StartsWith("To download update", CloseBoxes(Sub() a_Main.MenuItem41.PerformClick(), Sub(f) f.DialogResult = DialogResult.No).Single)
+            Assert.Equal({"About Easy Amortization"}, CloseBoxes(Sub() a_Main.MenuItem10.PerformClick(), Sub(f) a_About = f.Controls(0).Text))
+            Assert.Equal("Easy Amortization" & vbNewLine & "Version 7.0", a_About)
+        End Using
+    End Sub
+
 End Class
