@@ -3,13 +3,6 @@ Imports CrystalDecisions.Windows.Forms
 
 Public Class CalculatorTests
 
-    Private Shared Function Calculated(Of T As {EA.FormSchedule, New})() As T
-        Dim a_Form As New T
-        EnterLoan(a_Form)
-        Click(a_Form.btnCalculate)
-        Return a_Form
-    End Function
-
     Private Shared Function Cell(ByVal Form As EA.FormSchedule, ByVal Column As String, ByVal Row As Integer) As String
         Return CStr(Form.grdSchedule(Column, Row).Value)
     End Function
@@ -27,7 +20,7 @@ Public Class CalculatorTests
 
     <Fact>
     Public Sub RegularTenThousandAtTwelvePercentForAYearGivesTwelveLevelPayments()
-        Dim a_Form As EA.FormRegular = Calculated(Of EA.FormRegular)()
+        Dim a_Form As EA.FormRegular = Calculated(New EA.FormRegular)
 
         Assert.Equal(12, a_Form.grdSchedule.RowCount)
         Assert.Equal("$888.49", Cell(a_Form, "Payment", 0))
@@ -39,7 +32,7 @@ Public Class CalculatorTests
 
     <Fact>
     Public Sub ARateChangedOnARegularRowRaisesTheLaterPayments()
-        Dim a_Form As EA.FormRegular = Calculated(Of EA.FormRegular)()
+        Dim a_Form As EA.FormRegular = Calculated(New EA.FormRegular)
         a_Form.grdSchedule("Rate", 6).Value = "24%"
 
         Assert.Equal("$888.49", Cell(a_Form, "Payment", 5))
@@ -83,9 +76,7 @@ Public Class CalculatorTests
     <Fact>
     Public Sub AZeroTermIsRefusedAndLeavesTheScheduleAsItWas()
         For Each a_Form As EA.FormSchedule In New EA.FormSchedule() {New EA.FormRegular, New EA.FormBiWeekly, New EA.FormBalloon, New EA.FormInterestOnly, New EA.FormExtraPrincipalPayment, New EA.FormVariablePrincipalPayment}
-            EnterLoan(a_Form)
-            Click(a_Form.btnCalculate)
-            Dim a_Schedule As CSchedule = a_Form.tmp_Schedule
+            Dim a_Schedule As CSchedule = Calculated(a_Form).tmp_Schedule
             Dim a_Rows As Integer = a_Form.grdSchedule.RowCount
             Type(a_Form.txtTerm, "0")
 
@@ -97,7 +88,7 @@ Public Class CalculatorTests
 
     <Fact>
     Public Sub InterestOnlyRowsPayTheInterestAndARateChangeIsCarriedOn()
-        Dim a_Form As EA.FormInterestOnly = Calculated(Of EA.FormInterestOnly)()
+        Dim a_Form As EA.FormInterestOnly = Calculated(New EA.FormInterestOnly)
         Assert.Equal("$100.00", Cell(a_Form, "Payment", 0))
         Assert.Equal("$10,100.00", Cell(a_Form, "Payment", 11))
 
@@ -133,7 +124,7 @@ Public Class CalculatorTests
 
     <Fact>
     Public Sub AVariablePaymentRaisedOnARowSavesPaymentsAndInterest()
-        Dim a_Form As EA.FormVariablePrincipalPayment = Calculated(Of EA.FormVariablePrincipalPayment)()
+        Dim a_Form As EA.FormVariablePrincipalPayment = Calculated(New EA.FormVariablePrincipalPayment)
         a_Form.grdSchedule("Payment", 2).Value = "$3,000.00"
         Dim a_Loan As EA.CVariablePrincipal_Amortization = a_Form.tmp_VariablePrincipal_Amortization
 

@@ -75,6 +75,13 @@ Friend Module Loans
         Form.dtpFirstPayment.Value = New Date(2027, 1, 15)
     End Sub
 
+    ''' <summary>The calculator with the loan entered and its Calculate button clicked.</summary>
+    Function Calculated(Of T As EA.FormSchedule)(ByVal Form As T) As T
+        EnterLoan(Form)
+        Click(Form.btnCalculate)
+        Return Form
+    End Function
+
     ''' <summary>Everything a dialog shows: its boxes, lists, labels and grid rows.</summary>
     Function Shown(ByVal Form As Form) As String
         Dim a_Parts As List(Of String) = Form.Controls.Cast(Of Control).Where(Function(c) TypeOf c Is TextBox Or TypeOf c Is ComboBox Or TypeOf c Is DateTimePicker Or TypeOf c Is Label).Select(Function(c) c.Text).ToList

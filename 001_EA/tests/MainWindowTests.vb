@@ -21,10 +21,7 @@ Public Class MainWindowTests
     Private Shared Function CalculateAll(ByVal Main As EA.Form1) As List(Of Form)
         Dim a_Forms As New List(Of Form)
         For Each a_Name As String In {"m_formregular", "m_formballoon", "m_formBiweek", "m_formInterestOnly", "m_formFormExtraPrincipalPayment", "m_formFormVariablePrincipalPayment"}
-            Dim a_Form As EA.FormSchedule = Field(Of EA.FormSchedule)(Main, a_Name)
-            EnterLoan(a_Form)
-            Click(a_Form.btnCalculate)
-            a_Forms.Add(a_Form)
+            a_Forms.Add(Calculated(Field(Of EA.FormSchedule)(Main, a_Name)))
         Next
         Dim a_Quick As EA.FormQuick = Field(Of EA.FormQuick)(Main, "m_formFormQuick")
         Type(a_Quick.txtPrincipal, "10000", a_Quick.txtRate, "12%", a_Quick.txtTerm, "1")
@@ -58,9 +55,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub AFileOfAnotherVersionOrAuthorIsRefusedAndChangesNothing()
         Using a_Main As EA.Form1 = StartMainWindow()
-            Dim a_Regular As EA.FormRegular = Field(Of EA.FormRegular)(a_Main, "m_formregular")
-            EnterLoan(a_Regular)
-            Click(a_Regular.btnCalculate)
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
             Dim a_Schedule As CSchedule = a_Regular.tmp_Schedule
             CallHidden(a_Main, "SaveData", m_File)
             Dim a_Text As String = IO.File.ReadAllText(m_File)
@@ -102,9 +97,7 @@ Public Class MainWindowTests
                            a_Company.txtBorrower.Text = "Lee"
                            a_Company.btnOK.PerformClick()
                        End Sub)
-            Dim a_Regular As EA.FormRegular = Field(Of EA.FormRegular)(a_Main, "m_formregular")
-            EnterLoan(a_Regular)
-            Click(a_Regular.btnCalculate)
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
             Assert.Equal("Acme Loans", a_Regular.tmp_Regular_Amortization.Company)
             Assert.Equal("", a_Regular.tmp_Regular_Amortization.Borrower)
         End Using
@@ -113,9 +106,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ActivateRefusesAndPrintAndExportStayDisabled()
         Using a_Main As EA.Form1 = StartMainWindow()
-            Dim a_Regular As EA.FormRegular = Field(Of EA.FormRegular)(a_Main, "m_formregular")
-            EnterLoan(a_Regular)
-            Click(a_Regular.btnCalculate)
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
             Assert.Equal({"Activate"}, CloseBoxes(Sub() a_Main.MenuItem8.PerformClick(),
                                                   Sub(f)
                                                       f.Controls(0).Text = "1234-5678-9012"
@@ -132,9 +123,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub PreviewIsEnabledForACalculatorWithAScheduleAndShowsIt()
         Using a_Main As EA.Form1 = StartMainWindow()
-            Dim a_Regular As EA.FormRegular = Field(Of EA.FormRegular)(a_Main, "m_formregular")
-            EnterLoan(a_Regular)
-            Click(a_Regular.btnCalculate)
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
             Popup(a_Main.MenuItem16)
             Assert.True(a_Main.MenuItem20.Enabled)
             Assert.False(a_Main.MenuItem21.Enabled)
@@ -152,9 +141,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ExportWritesAHeaderAndALinePerRowForAnActivatedCopyOnly()
         IO.File.Delete(m_File)
-        Dim a_Regular As New EA.FormRegular
-        EnterLoan(a_Regular)
-        Click(a_Regular.btnCalculate)
+        Dim a_Regular As EA.FormRegular = Calculated(New EA.FormRegular)
         a_Regular.ExportTo(m_File)
         Assert.False(IO.File.Exists(m_File))
 
