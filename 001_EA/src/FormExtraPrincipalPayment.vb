@@ -43,11 +43,6 @@ Public Class FormExtraPrincipalPayment
         SetBox(txtExtraPrincipal, tmp_ExtraPrincipal_Amortization.ExtraPrincipal)
     End Sub
 
-    ''' <summary>Payments the extra saves against the whole term.</summary>
-    Private Function PaymentsSaved() As Integer
-        Return tmp_Schedule.m_Result.Length - tmp_Schedule.Payments
-    End Function
-
     Protected Overrides Function MoreTotals() As String
         Return "Total periodical payment: " & Money(tmp_ExtraPrincipal_Amortization.TotalPay) & "    Interest saved: " &
             Money(tmp_ExtraPrincipal_Amortization.InterestSave) & "    Payments saved: " & PaymentsSaved()

@@ -129,6 +129,11 @@ Public MustInherit Class FormSchedule
         ShowSchedule()
     End Sub
 
+    ''' <summary>Payments the schedule no longer needs of the whole term it was worked out for.</summary>
+    Protected Function PaymentsSaved() As Integer
+        Return tmp_Schedule.m_Result.Length - tmp_Schedule.Payments
+    End Function
+
     Protected Function Money(ByVal Value As Decimal) As String
         Return Value.ToString(MoneyMask)
     End Function

@@ -56,11 +56,6 @@ Public Class FormVariablePrincipalPayment
         a_Loan.InterestSave = a_Unchanged - tmp_Schedule.FinanceCharge
     End Sub
 
-    ''' <summary>Payments the changes save against the whole term.</summary>
-    Private Function PaymentsSaved() As Integer
-        Return tmp_Schedule.m_Result.Length - tmp_Schedule.Payments
-    End Function
-
     Protected Overrides Function MoreTotals() As String
         Return "Additional payments: " & tmp_VariablePrincipal_Amortization.AddPrincipalPayment & "    Interest saved: " &
             Money(tmp_VariablePrincipal_Amortization.InterestSave) & "    Payments saved: " & PaymentsSaved()
