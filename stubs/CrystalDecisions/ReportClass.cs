@@ -115,11 +115,22 @@ namespace CrystalDecisions.CrystalReports.Engine
 				document.PrinterSettings.Collate = collated;
 				document.PrintPage += (sender, e) =>
 				{
-					float y = e.MarginBounds.Top;
-					while (next < lines.Length && y + font.Height <= e.MarginBounds.Bottom)
+					// Mono's printer surface counts in points (1/72 inch), while the page's bounds
+					// are in hundredths of an inch: the transform makes them agree. Mono hands the
+					// same graphics to every page, so each page starts from no transform.
+					e.Graphics.ResetTransform();
+					if (Type.GetType("Mono.Runtime") != null)
 					{
-						e.Graphics.DrawString(lines[next++], font, Brushes.Black, e.MarginBounds.Left, y);
-						y += font.Height;
+						e.Graphics.ScaleTransform(0.72f, 0.72f);
+					}
+					// The print shrinks until the widest line keeps to the margins.
+					float scale = Math.Min(1f, e.MarginBounds.Width / lines.Max(l => e.Graphics.MeasureString(l, font).Width));
+					e.Graphics.ScaleTransform(scale, scale);
+					float y = e.MarginBounds.Top;
+					while (next < lines.Length && y + font.Height * scale <= e.MarginBounds.Bottom)
+					{
+						e.Graphics.DrawString(lines[next++], font, Brushes.Black, e.MarginBounds.Left / scale, y / scale);
+						y += font.Height * scale;
 					}
 					e.HasMorePages = next < lines.Length;
 				};
