@@ -21,8 +21,10 @@ namespace VelleDex
 		#region " Private Functions "
 		/// <summary>
 		/// Counts the instalments that fit inside the term, beginning with the first payment date.
-		/// Each step that still falls strictly before the end date adds one. For example, a term of
-		/// 3 months paid monthly gives 3, and a term of 10 weeks paid at 52 per year gives 10.
+		/// Each date is stepped from the first payment date, as Calc steps them, so a month-end date
+		/// does not drift; each that still falls strictly before the end date adds one. For example,
+		/// a term of 3 months paid monthly gives 3, 12 months from 31 January gives 12, and a term
+		/// of 10 weeks paid at 52 per year gives 10.
 		/// </summary>
 		public int GetPayments() 
 		{
@@ -47,30 +49,30 @@ namespace VelleDex
 				switch (NumPaymentperYear) 
 				{
                     case 1:
-                        sDate = sDate.AddYears(1);
+                        sDate = DateFirstPayment.AddYears(nBalloon);
                         break;
                     case 2:
-                        sDate = sDate.AddMonths(6);
+                        sDate = DateFirstPayment.AddMonths(6 * nBalloon);
                         break;
                     case 3:
-                        sDate = sDate.AddMonths(4);
+                        sDate = DateFirstPayment.AddMonths(4 * nBalloon);
                         break;
                     case 4:
-                        sDate = sDate.AddMonths(3);
+                        sDate = DateFirstPayment.AddMonths(3 * nBalloon);
                         break;
                     case 6:
-                        sDate = sDate.AddMonths(2);
+                        sDate = DateFirstPayment.AddMonths(2 * nBalloon);
                         break;
                     case 12:
-                        sDate = sDate.AddMonths(1);
+                        sDate = DateFirstPayment.AddMonths(nBalloon);
                         break;
                     case 52:
-                        sDate = sDate.AddDays(7);
+                        sDate = DateFirstPayment.AddDays(7 * nBalloon);
                         break;
                     default:
                         // Other frequencies step by a whole number of days, so 24 per year gives
                         // 365/24 = 15 days.
-                        sDate = sDate.AddDays((int)(365 / NumPaymentperYear));
+                        sDate = DateFirstPayment.AddDays((int)(365 / NumPaymentperYear) * nBalloon);
                         break;
 				}
 				if (sDate >= eDate) 

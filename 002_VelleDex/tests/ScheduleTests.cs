@@ -105,6 +105,16 @@ namespace VelleDex.Tests
 		}
 
 		[Fact]
+		public void BalloonCountsATermInMonthsFromAMonthEndFirstPaymentWithoutDrift()
+		{
+			CBalloon_Amortization a = Loan(new CBalloon_Amortization { DurationType = 1, BalloonPayments = 12 });
+			a.NumYearofLoan = 12;
+
+			Assert.Equal(12, a.GetPayments());
+			Assert.Equal(888.49m, a.Calc().RegularPayment);
+		}
+
+		[Fact]
 		public void ReCalculateFromARowWithANewRateOrANewPayment()
 		{
 			CSchedule s = Loan(new CRegular_Amortization()).Calc();
