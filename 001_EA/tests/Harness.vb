@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Microsoft.Win32
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -44,9 +45,12 @@ Friend Module Harness
         CallHidden(Item, "OnPopup", EventArgs.Empty)
     End Sub
 
-    ''' <summary>The main window, shown, with no registry settings left from earlier runs.</summary>
+    ''' <summary>
+    ''' The main window, shown, with no registry settings: a test that starts it inherits
+    ''' KeepsUserSettings, which gives the user's back.
+    ''' </summary>
     Function StartMainWindow() As EA.Form1
-        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\ValdaLor", False)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\ValdaLor", False)
         Dim a_Main As New EA.Form1
         a_Main.Show()
         Return a_Main
@@ -65,6 +69,48 @@ Friend Module Harness
     End Function
 
 End Module
+
+''' <summary>
+''' A test class that inherits this leaves the user's settings under Software\ValdaLor as each of
+''' its tests found them.
+''' </summary>
+Public MustInherit Class KeepsUserSettings
+    Implements IDisposable
+
+    Private Const Settings As String = "Software\ValdaLor"
+    Private ReadOnly m_Keys As New List(Of String)
+    Private ReadOnly m_Values As New List(Of Tuple(Of String, String, Object, RegistryValueKind))
+
+    Protected Sub New()
+        Keep(Settings)
+    End Sub
+
+    Private Sub Keep(ByVal Path As String)
+        Using a_Key As RegistryKey = Registry.CurrentUser.OpenSubKey(Path)
+            If a_Key Is Nothing Then Exit Sub
+            m_Keys.Add(Path)
+            For Each a_Name As String In a_Key.GetValueNames
+                m_Values.Add(Tuple.Create(Path, a_Name, a_Key.GetValue(a_Name), a_Key.GetValueKind(a_Name)))
+            Next
+            For Each a_Name As String In a_Key.GetSubKeyNames
+                Keep(Path & "\" & a_Name)
+            Next
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Registry.CurrentUser.DeleteSubKeyTree(Settings, False)
+        For Each a_Path As String In m_Keys
+            Registry.CurrentUser.CreateSubKey(a_Path).Dispose()
+        Next
+        For Each a_Value In m_Values
+            Using a_Key As RegistryKey = Registry.CurrentUser.CreateSubKey(a_Value.Item1)
+                a_Key.SetValue(a_Value.Item2, a_Value.Item3, a_Value.Item4)
+            End Using
+        Next
+    End Sub
+
+End Class
 
 Friend Module Loans
 

@@ -2,6 +2,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Windows.Forms
 
 Public Class MainWindowTests
+    Inherits KeepsUserSettings
 
     Private ReadOnly m_File As String = IO.Path.Combine(IO.Path.GetTempPath, "ea-test.EAW")
 

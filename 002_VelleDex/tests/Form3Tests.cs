@@ -1,3 +1,5 @@
+using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
@@ -52,13 +54,40 @@ namespace VelleDex.Tests
 			Assert.Equal("", box.Text);
 		}
 
+		const string CompanyPath = @"Software\ValdaLor\EAW\Company";
+
+		/// <summary>Runs action, then leaves the user's company data as it was found.</summary>
+		static void KeepingCompanyData(Action action)
+		{
+			string absent = new[] { @"Software\ValdaLor", @"Software\ValdaLor\EAW", CompanyPath }.FirstOrDefault(p =>
+			{
+				using (RegistryKey key = Registry.CurrentUser.OpenSubKey(p)) return key == null;
+			});
+			List<Tuple<string, object, RegistryValueKind>> values = new List<Tuple<string, object, RegistryValueKind>>();
+			using (RegistryKey key = Registry.CurrentUser.OpenSubKey(CompanyPath))
+				if (key != null) values.AddRange(key.GetValueNames().Select(n => Tuple.Create(n, key.GetValue(n), key.GetValueKind(n))));
+			try
+			{
+				action();
+			}
+			finally
+			{
+				Registry.CurrentUser.DeleteSubKeyTree(absent ?? CompanyPath, false);
+				if (absent == null)
+					using (RegistryKey key = Registry.CurrentUser.CreateSubKey(CompanyPath))
+						values.ForEach(v => key.SetValue(v.Item1, v.Item2, v.Item3));
+			}
+		}
+
 		[Fact]
 		public void CompanyDataSavedIsLoadedAgain()
 		{
-			new CCompanyData { Company = "Acme Loans", Prepareby = "Pat", Borrower = "Lee", Comment = "Draft", bCompany = true, bComment = true }.SaveData();
 			CCompanyData read = new CCompanyData();
-			read.LoadData();
-			Registry.CurrentUser.DeleteSubKeyTree(@"Software\ValdaLor\EAW\Company");
+			KeepingCompanyData(() =>
+			{
+				new CCompanyData { Company = "Acme Loans", Prepareby = "Pat", Borrower = "Lee", Comment = "Draft", bCompany = true, bComment = true }.SaveData();
+				read.LoadData();
+			});
 
 			Assert.Equal(new object[] { "Acme Loans", "Pat", "Lee", "Draft", true, false, false, true },
 				new object[] { read.Company, read.Prepareby, read.Borrower, read.Comment, read.bCompany, read.bPrepareby, read.bBorrower, read.bComment });
