@@ -57,6 +57,7 @@ Public Class FormBiWeekly
 
     Protected Overrides Sub FillReport(ByVal Report As FormReport)
         Report.m_DurationType = tmp_BiWeekly_Amortization.DaysperYear
+        Report.m_Duration = tmp_Schedule.LoanofYear.ToString
     End Sub
 
 End Class

@@ -55,7 +55,7 @@ Public Class CalculatorTests
         Assert.InRange(a_Form.grdSchedule.RowCount, 20, 25)
         Assert.True(a_Loan.InterestSave > 0)
         Assert.Contains("Interest saved: " & a_Loan.InterestSave.ToString("$#,##0.00"), a_Form.lblTotals.Text)
-        Assert.Equal({"365 Days/Year"}, Previewed(a_Form, "txtBaseOn"))
+        Assert.Equal({"365 Days/Year", "1 Years"}, Previewed(a_Form, "txtBaseOn", "txtDuration"))
     End Sub
 
     <Fact>
