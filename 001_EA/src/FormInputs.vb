@@ -87,8 +87,11 @@ Public MustInherit Class FormInputs
         m_Top += 27
     End Sub
 
+    ''' <summary>A box's value; a rate typed as a plain number is a percent, so 6.5 is 0.065.</summary>
     Protected Function BoxValue(ByVal Box As TextBox) As Decimal
-        Return CDec(UnFmt_T_B(Box))
+        Dim a_Value As Decimal = CDec(UnFmt_T_B(Box))
+        If CStr(Box.Tag) = RateMask And Box.Text.IndexOf("%") < 0 Then a_Value /= 100
+        Return a_Value
     End Function
 
     ''' <summary>A count box's value; a negative one counts as none.</summary>
@@ -120,9 +123,7 @@ Public MustInherit Class FormInputs
     Private Sub Box_Leave(ByVal sender As Object, ByVal e As EventArgs)
         Dim a_Box As TextBox = CType(sender, TextBox)
         Dim a_Value As Decimal
-        If Decimal.TryParse(a_Box.Text, a_Value) Then
-            a_Box.Text = Fmt_T_B(a_Box)
-        End If
+        If Decimal.TryParse(a_Box.Text, a_Value) Then SetBox(a_Box, BoxValue(a_Box))
     End Sub
 
 End Class

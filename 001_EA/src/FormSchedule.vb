@@ -164,7 +164,8 @@ Public MustInherit Class FormSchedule
         Dim a_Cell As New TextBox
         a_Cell.Text = CStr(grdSchedule(e.ColumnIndex, e.RowIndex).Value)
         If a_RateChanged Then
-            tmp_Schedule.m_Result(e.RowIndex).InterestRate = CDec(UnFmt_T_B(a_Cell))
+            a_Cell.Tag = RateMask
+            tmp_Schedule.m_Result(e.RowIndex).InterestRate = BoxValue(a_Cell)
         Else
             tmp_Schedule.m_Result(e.RowIndex).Payment = CDec(UnFmt_T_B(a_Cell))
         End If

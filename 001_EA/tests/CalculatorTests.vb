@@ -31,6 +31,23 @@ Public Class CalculatorTests
     End Sub
 
     <Fact>
+    Public Sub ARateTypedAsAPlainNumberIsAPercentInABoxAndInARow()
+        Dim a_Form As New EA.FormRegular
+        EnterLoan(a_Form)
+        Type(a_Form.txtRate, "6.5")
+        CallHidden(a_Form.txtRate, "OnLeave", EventArgs.Empty)
+        Assert.Equal("6.500%", a_Form.txtRate.Text)
+
+        Type(a_Form.txtRate, "6.5")
+        Click(a_Form.btnCalculate)
+        Assert.Equal(0.065D, a_Form.tmp_Schedule.InterestRate)
+        Assert.Equal("$862.96", Cell(a_Form, "Payment", 0))
+
+        a_Form.grdSchedule("Rate", 6).Value = "9"
+        Assert.Equal("9.000%", Cell(a_Form, "Rate", 11))
+    End Sub
+
+    <Fact>
     Public Sub ARateChangedOnARegularRowRaisesTheLaterPayments()
         Dim a_Form As EA.FormRegular = Calculated(New EA.FormRegular)
         a_Form.grdSchedule("Rate", 6).Value = "24%"

@@ -116,7 +116,7 @@ Friend Module Loans
 
     ''' <summary>10,000 at 12% for one year, paid monthly, typed into a calculator's boxes.</summary>
     Sub EnterLoan(ByVal Form As EA.FormSchedule)
-        Type(Form.txtPrincipal, "10000", Form.txtRate, "12%", Form.txtTerm, "1")
+        Type(Form.txtPrincipal, "10000", Form.txtRate, "12", Form.txtTerm, "1")
         If Form.txtPaymentsPerYear IsNot Nothing Then Type(Form.txtPaymentsPerYear, "12")
         Form.dtpFirstPayment.Value = New Date(2027, 1, 15)
     End Sub

@@ -25,7 +25,7 @@ Public Class MainWindowTests
             a_Forms.Add(Calculated(Field(Of EA.FormSchedule)(Main, a_Name)))
         Next
         Dim a_Quick As EA.FormQuick = Field(Of EA.FormQuick)(Main, "m_formFormQuick")
-        Type(a_Quick.txtPrincipal, "10000", a_Quick.txtRate, "12%", a_Quick.txtTerm, "1")
+        Type(a_Quick.txtPrincipal, "10000", a_Quick.txtRate, "12", a_Quick.txtTerm, "1")
         Click(a_Quick.btnCalculate)
         a_Forms.Add(a_Quick)
         Return a_Forms

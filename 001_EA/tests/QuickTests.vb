@@ -11,7 +11,7 @@ Public Class QuickTests
 
     Private Shared Function Quick() As EA.FormQuick
         Dim a_Form As New EA.FormQuick
-        Type(a_Form.txtPrincipal, "10000", a_Form.txtRate, "12%", a_Form.txtTerm, "1", a_Form.txtPayment, "888.49")
+        Type(a_Form.txtPrincipal, "10000", a_Form.txtRate, "12", a_Form.txtTerm, "1", a_Form.txtPayment, "888.49")
         Return a_Form
     End Function
 
