@@ -127,7 +127,8 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Returns False when the user cancels the dialog, and callers treat that as a reason to abort.
+    ''' Returns False when the user cancels the dialog or the file cannot be written, and callers
+    ''' treat that as a reason to abort.
     ''' The name is filled in only when a file name is already known.
     ''' </summary>
     Private Function SaveAs() As Boolean
@@ -142,8 +143,11 @@ Partial Public Class Form1
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             Dim szfile As String = SaveFileDialog1.FileName
-            SaveData(szfile)
-            Return True
+            Try
+                Return SaveData(szfile)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
 
         Return False
@@ -374,7 +378,12 @@ Partial Public Class Form1
     Private Function FileSave() As Boolean
         If m_FileName Is Nothing Then Return SaveAs()
         If m_FileName.Length = 0 Then Return SaveAs()
-        Return SaveData(CStr(m_FileName))
+        Try
+            Return SaveData(CStr(m_FileName))
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End Try
 
     End Function
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
@@ -382,15 +391,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
-        ' Tag is compared as a number through late binding. End exits at once without raising
-        ' FormClosing.
+        ' Tag is compared as a number through late binding. Close, New and Open do what File >
+        ' Exit, New and Open do, which ask to save unsaved changes first.
         If e.Button.Tag = 13 Then '//Close
-            End
+            MenuItem17_Click(sender, e)
         End If
         If e.Button.Tag = 1 Then '//New
-            NewFile()
+            MenuItem2_Click(sender, e)
         ElseIf e.Button.Tag = 2 Then '//Open
-            Openfile()
+            MenuItem3_Click(sender, e)
         ElseIf e.Button.Tag = 3 Then '//Save
             FileSave()
         ElseIf e.Button.Tag = 4 Then '//Company Info 
@@ -474,7 +483,10 @@ Partial Public Class Form1
     ''' Replaces all seven schedule forms with new instances, which discards every unsaved value.
     ''' </summary>
     Sub NewFile()
-        'Reset all data
+        'Reset all data; the replaced forms are disposed, which frees their windows
+        For Each a_Form As Form In New Form() {m_formregular, m_formballoon, m_formBiweek, m_formFormQuick, m_formFormVariablePrincipalPayment, m_formFormExtraPrincipalPayment, m_formInterestOnly}
+            a_Form.Dispose()
+        Next
         m_formregular = New FormRegular
         m_formballoon = New FormBalloon
         m_formBiweek = New FormBiWeekly
@@ -749,6 +761,8 @@ Partial Public Class Form1
                 End If
             Catch ex As Exception
 
+            Finally
+                If Not a_RegistrationKey Is Nothing Then a_RegistrationKey.Close()
             End Try
             Return a_Result
         End Get
@@ -761,6 +775,8 @@ Partial Public Class Form1
                 a_RegistrationKey.SetValue("ProductUpdate", Value.ToString, Microsoft.Win32.RegistryValueKind.String)
             Catch ex As Exception
 
+            Finally
+                If Not a_RegistrationKey Is Nothing Then a_RegistrationKey.Close()
             End Try
 
         End Set

@@ -54,6 +54,32 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ASaveThatCannotBeWrittenSaysWhyAndKeepsTheChanges()
+        Using a_Main As EA.Form1 = StartMainWindow()
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
+            ' Yes to the prompt to save, then Save As into a folder that is not there.
+            a_Main.SaveFileDialog1.FileName = IO.Path.Combine(IO.Path.GetTempPath, "no-such-folder", "ea-test.EAW")
+            Dim a_Shown As List(Of String) = CloseBoxes(Sub() a_Main.MenuItem2.PerformClick(), Sub(f) If f.Text = "Warning" Then f.DialogResult = DialogResult.Yes Else If f.AcceptButton IsNot Nothing Then CType(f.AcceptButton, Button).PerformClick())
+            Assert.Equal("Do you want to save the changes?", a_Shown(0))
+            Assert.Contains("no-such-folder", a_Shown.Last)
+            Assert.Same(a_Regular, Field(Of EA.FormRegular)(a_Main, "m_formregular"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheToolbarsNewOpenAndCloseAskToSaveChangesFirst()
+        Using a_Main As EA.Form1 = StartMainWindow()
+            Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
+            For Each a_Button As ToolBarButton In {a_Main.ToolBarButton10, a_Main.ToolBarButton12, a_Main.ToolBarButton15}
+                Assert.Equal({"Do you want to save the changes?"}, CloseBoxes(Sub() CallHidden(a_Main, "ToolBar1_ButtonClick", a_Main.ToolBar1, New ToolBarButtonClickEventArgs(a_Button)),
+                                                                             Sub(f) f.DialogResult = DialogResult.Cancel))
+            Next
+            Assert.Same(a_Regular, Field(Of EA.FormRegular)(a_Main, "m_formregular"))
+            Assert.True(a_Main.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFileOfAnotherVersionOrAuthorIsRefusedAndChangesNothing()
         Using a_Main As EA.Form1 = StartMainWindow()
             Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
