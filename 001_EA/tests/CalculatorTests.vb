@@ -114,6 +114,11 @@ Public Class CalculatorTests
         Assert.Equal("$100.00", Cell(a_Form, "Payment", 5))
         Assert.Equal("$200.00", Cell(a_Form, "Payment", 6))
         Assert.Equal("$10,200.00", Cell(a_Form, "Payment", 11))
+
+        Type(a_Form.txtTerm, "12")
+        a_Form.cboDurationType.SelectedIndex = 2
+        Click(a_Form.btnCalculate)
+        Assert.Equal({"12", "Duration of Loan in Payments"}, Previewed(a_Form, "txtDuration", "Text22"))
     End Sub
 
     <Fact>

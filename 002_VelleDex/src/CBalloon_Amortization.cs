@@ -24,11 +24,16 @@ namespace VelleDex
 		/// Each date is stepped from the first payment date, as Calc steps them, so a month-end date
 		/// does not drift; each that still falls strictly before the end date adds one. For example,
 		/// a term of 3 months paid monthly gives 3, 12 months from 31 January gives 12, and a term
-		/// of 10 weeks paid at 52 per year gives 10.
+		/// of 10 weeks paid at 52 per year gives 10. With no payments a year none fit, as with a term
+		/// in years.
 		/// </summary>
 		public int GetPayments() 
 		{
 			int nBalloon = 0;
+			if (NumPaymentperYear == 0)
+			{
+				return 0;
+			}
 			DateTime sDate = DateFirstPayment;
 			DateTime eDate = DateFirstPayment;
 			switch (DurationType) 
@@ -113,12 +118,17 @@ namespace VelleDex
 
 			CSchedule result = new CSchedule(nPayments);
 
-			// This check comes after the payment count, so with a term in years a zero frequency
-			// is caught first by the zero-payments message.
+			// This check comes after the payment count, so a zero frequency is caught first by the
+			// zero-payments message.
 			if (NumPaymentperYear == 0) 
 			{
 				MessageBox.Show("Number of Payment/year must bigger than 0", "Error");
 				return null;
+			}
+			// With no balloon payment given, the balloon comes with the last payment of the term.
+			if (BalloonPayments < 1)
+			{
+				BalloonPayments = (int)nPayments;
 			}
 
 
@@ -239,8 +249,7 @@ namespace VelleDex
 				}
 			}
 			// Payments is reset to the number of rows actually filled, which may be fewer than the
-			// nPayments allocated when the loan pays off early. If BalloonPayments is zero, i is
-			// zero here and the index Payments-1 below is -1.
+			// nPayments allocated when the loan pays off early.
 			result.Payments = i;
 			
 			// If the regular instalments did not clear the loan within BalloonPayments periods,

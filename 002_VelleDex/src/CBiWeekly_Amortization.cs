@@ -94,7 +94,17 @@ namespace VelleDex
             result.FinanceCharge+=result.m_Result[0].InterestPortion;
             #endregion
 
-            int i;
+            int i = 0;
+            // A first payment that already clears the balance is trimmed as a last one is below.
+            if (result.m_Result[0].RemainPrincipal<=0)
+            {
+                result.m_Result[0].PrincipalPortion+=result.m_Result[0].RemainPrincipal;
+                result.m_Result[0].Payment+=result.m_Result[0].RemainPrincipal;
+                result.TotalofPayment+=result.m_Result[0].RemainPrincipal;
+                result.m_Result[0].RemainPrincipal=0.00m;
+                result.FinalPayment=result.m_Result[0].Payment;
+            }
+            else
             for (i=1;i<26*NumYearofLoan;i++)
             {
                 result.m_Result[i].Payment= Regular_Payment;
@@ -131,7 +141,13 @@ namespace VelleDex
             }
             result.RegularPayment=Regular_Payment;
             #endregion
-            // i is the index of the last filled row, so the count is one more.
+            // i is the index of the last filled row, so the count is one more; a loop that ran
+            // the whole term without clearing the balance ends one past its last row.
+            if (i==26*NumYearofLoan)
+            {
+                i--;
+                result.FinalPayment=result.m_Result[i].Payment;
+            }
             NumofPayments = i+1;
             result.Payments=i+1;
             // Compares the full monthly term with the biweekly total. For example, 500*12*5 =

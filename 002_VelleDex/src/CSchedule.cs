@@ -192,8 +192,9 @@ namespace VelleDex
 				// Level-payment formula from instalment posi onward: Principal * q * (1+q)^n /
 				// ((1+q)^n - 1), where q is the rate per instalment and n is the number of
 				// instalments left. For example, 1000 at 0.12 with 12 payments a year gives q =
-				// 0.01, n = 12, (1.01)^12 ≈ 1.1268 and a payment of about 88.85.
-				decimal sres1 =(decimal)((double)m_Result[posi].Principal * qq1 *(px1 /(px1-1.0)));
+				// 0.01, n = 12, (1.01)^12 ≈ 1.1268 and a payment of about 88.85. At a zero rate the
+				// principal is shared out over the instalments left.
+				decimal sres1 = qq1 == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * qq1 *(px1 /(px1-1.0)));
 				for (i=posi;i<Payments;i++)
 				{
 					m_Result[i].Payment = decimal.Round(sres1,2);
@@ -297,7 +298,7 @@ namespace VelleDex
                 {
                     px1 = px1 * (qq1 + 1);
                 }
-                decimal sres1 = (decimal)((double)m_Result[posi].Principal * qq1 * (px1 / (px1 - 1.0)));
+                decimal sres1 = qq1 == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * qq1 * (px1 / (px1 - 1.0)));
                 for (i = posi; i < Payments; i++)
                 {
                     m_Result[i].Payment = decimal.Round(sres1, 2);

@@ -171,15 +171,15 @@ namespace VelleDex
 			
 			// A mask with ";" holds positive and negative sections. The absolute value is
 			// formatted with the section for its sign, so that section supplies the sign: Tag
-			// "$#,##0.00;($#,##0.00)" with "-1234.5" gives "($1,234.50)".
+			// "$#,##0.00;($#,##0.00)" with "-1234.5" or "(1234.5)" gives "($1,234.50)".
 			if (strMask.IndexOf(";") > 0)
 			{
 				if (roTB.Text.IndexOf("-") >= 0 || 
-					(roTB.Text.IndexOf("(")>0 && roTB.Text.IndexOf(")")>0))
+					(roTB.Text.IndexOf("(")>=0 && roTB.Text.IndexOf(")")>0))
 				{
 					try
 					{
-						decValue = Math.Abs((Convert.ToDecimal(roTB.Text)));
+						decValue = Math.Abs(decimal.Parse(roTB.Text, System.Globalization.NumberStyles.Number | System.Globalization.NumberStyles.AllowParentheses));
 					}
 					catch (FormatException)
 					{

@@ -247,8 +247,8 @@ namespace VelleDex
 						CrystalDecisions.CrystalReports.Engine.TextObject).Text = m_Total;
 					(crplyintonly.ReportDefinition.ReportObjects["txtTotalPayments"] as 
 						CrystalDecisions.CrystalReports.Engine.TextObject).Text = m_TotalPayments;
-					// Only years and months are handled here. With m_DurationType 2 or any other
-					// value, txtDuration and Text22 keep the text the layout was designed with, so
+					// Years, months and payments are handled here. With any other value,
+					// txtDuration and Text22 keep the text the layout was designed with, so
 					// m_Duration does not appear at all.
 					switch (m_DurationType)
 					{
@@ -263,6 +263,12 @@ namespace VelleDex
 								CrystalDecisions.CrystalReports.Engine.TextObject).Text = m_Duration + " Months";
 							(crplyintonly.ReportDefinition.ReportObjects["Text22"] as 
 								CrystalDecisions.CrystalReports.Engine.TextObject).Text = "Duration of Loan in Months";
+							break;
+						case 2:
+							(crplyintonly.ReportDefinition.ReportObjects["txtDuration"] as
+								CrystalDecisions.CrystalReports.Engine.TextObject).Text = m_Duration;
+							(crplyintonly.ReportDefinition.ReportObjects["Text22"] as 
+								CrystalDecisions.CrystalReports.Engine.TextObject).Text = "Duration of Loan in Payments";
 							break;
 					}
 					crystalReportViewer1.ReportSource = crplyintonly;

@@ -294,11 +294,16 @@ namespace VelleDex
         private void CalcPayment(int m_PaymentperYear, decimal m_Principal, double m_Rate, int m_N, out decimal m_Payment)
         {
             double temp = PowerInterest(m_Rate, m_N);
-            // Needs a positive rate, at least one payment, and no overflow (which gives -1).
+            // Needs a positive rate, at least one payment, and no overflow (which gives -1); at a
+            // zero rate the principal is shared out over the payments.
             if (temp > 1)
             {
                 m_Payment = (decimal)(double)(((double)(m_Principal)) * m_Rate * temp / (temp - 1.0));
                 m_Payment = decimal.Round(m_Payment, 2);
+            }
+            else if (m_Rate == 0 && m_N > 0)
+            {
+                m_Payment = decimal.Round(m_Principal / m_N, 2);
             }
             else
             {

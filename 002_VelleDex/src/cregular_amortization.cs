@@ -115,12 +115,16 @@ namespace VelleDex
         /// <summary>
         /// Level payment for a loan of pamount over payments periods at pmRate per period: pamount
         /// * r * x / (x - 1), with x = (1 + r)^payments. For 1000 at 0.01 over 12 periods, x is
-        /// about 1.1268 and the payment about 88.85. pmRate must be nonzero, since x - 1 is then
-        /// zero.
+        /// about 1.1268 and the payment about 88.85. At a zero rate, where x - 1 is zero, the
+        /// payment is pamount / payments.
         /// </summary>
         protected internal decimal CalcP(int payments, double pmRate, decimal pamount)
         {
             decimal temp2;  //regular payment
+            if (pmRate == 0)
+            {
+                return pamount / payments;
+            }
             double x = 1.0;
             //Calculate the compound number
             for (int i = 0; i < payments; i++)
@@ -160,8 +164,8 @@ namespace VelleDex
             {
                 x *= (1.0 + r);
             }
-            //Calculate Payment Of Loan
-            pmt_amount = (decimal)((double)(temp2) * r * (x / (x - 1.0)));
+            //Calculate Payment Of Loan; at a zero rate the net amount is shared out over the payments
+            pmt_amount = r == 0 ? temp2 / (m_NumPaymentperYear * m_NumYearofLoan) : (decimal)((double)(temp2) * r * (x / (x - 1.0)));
             //fill properties
             result.Duration = m_NumYearofLoan;
             result.FinalPayment = -1;

@@ -35,6 +35,7 @@ namespace VelleDex.Tests
 			const string money = "$#,##0.00;($#,##0.00)";
 			Assert.Equal("$1,234.50", f.Fmt_T_B(Box("1234.5", money)));
 			Assert.Equal("($1,234.50)", f.Fmt_T_B(Box("-1234.5", money)));
+			Assert.Equal("($1,234.50)", f.Fmt_T_B(Box("(1234.5)", money)));
 			Assert.Equal("12.500%", f.Fmt_T_B(Box("0.125", "0.000%")));
 			Assert.Equal("0.000%", f.Fmt_T_B(Box("x", "0.000%")));
 		}

@@ -21,6 +21,10 @@ namespace VelleDex.Tests
 			Assert.True(q.CalcQ(3));
 			Assert.Equal(888.49m, q.Regular_Payment);
 
+			q.AnnualInterestRate = 0m;
+			Assert.Empty(Boxes.Close(() => q.CalcQ(3)));
+			Assert.Equal(833.33m, q.Regular_Payment);
+
 			q = Loan();
 			q.PrincipalAmount = 0m;
 			q.CalcQ(0);

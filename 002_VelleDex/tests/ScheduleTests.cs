@@ -45,6 +45,37 @@ namespace VelleDex.Tests
 				Assert.Equal(new[] { "Number of Payments must bigger than 0" }, Boxes.Close(() => s = a.Calc()));
 				Assert.Null(s);
 			}
+
+			CBalloon_Amortization m = Loan(new CBalloon_Amortization { DurationType = 1, BalloonPayments = 1 });
+			m.NumYearofLoan = 24;
+			m.NumPaymentperYear = 0;
+			Assert.Equal(new[] { "Number of Payments must bigger than 0" }, Boxes.Close(() => Assert.Null(m.Calc())));
+		}
+
+		[Fact]
+		public void AZeroRateSharesThePrincipalOutEvenly()
+		{
+			CRegular_Amortization a = Loan(new CRegular_Amortization());
+			a.AnnualInterestRate = 0m;
+			CSchedule s = a.Calc();
+			Assert.Equal(833.33m, s.m_Result[0].Payment);
+			Assert.Equal(0m, s.FinanceCharge);
+			Assert.Equal(0m, s.m_Result[11].RemainPrincipal);
+
+			s = Loan(new CRegular_Amortization()).Calc();
+			s.m_Result[6].InterestRate = 0m;
+			s.ReCalculate(6, true, false);
+			Assert.Equal(decimal.Round(s.m_Result[6].Principal / 6, 2), s.m_Result[6].Payment);
+			Assert.Equal(0m, s.m_Result[6].Interest);
+
+			s.m_Result[9].InterestRate = 0m;
+			s.ReCalculate1(9, true, false);
+			Assert.Equal(decimal.Round(s.m_Result[9].Principal / 3, 2), s.m_Result[9].Payment);
+			Assert.Equal(0m, s.m_Result[11].RemainPrincipal);
+
+			CBalloon_Amortization b = Loan(new CBalloon_Amortization { BalloonPayments = 12 });
+			b.AnnualInterestRate = 0m;
+			Assert.Equal(833.33m, b.Calc().RegularPayment);
 		}
 
 		[Fact]
@@ -59,6 +90,12 @@ namespace VelleDex.Tests
 			Assert.Equal(0m, s.m_Result[s.Payments - 1].RemainPrincipal);
 			Assert.Equal(888.49m * 12 - s.TotalofPayment, a.InterestSave);
 			Assert.True(a.InterestSave > 0);
+
+			a = Loan(new CBiWeekly_Amortization { Regular_Payment = 100m });
+			s = a.Calc();
+			Assert.Equal(26, s.Payments);
+			Assert.Equal(26, a.NumofPayments);
+			Assert.Equal(100m, s.FinalPayment);
 		}
 
 		[Fact]
@@ -82,6 +119,11 @@ namespace VelleDex.Tests
 			Assert.Equal(222.44m, s.m_Result[10].Payment);
 			Assert.Equal(s.m_Result[11].Principal + s.m_Result[11].Interest, s.FinalPayment);
 			Assert.Equal(s.FinalPayment, a.BalloonPayment);
+			Assert.Equal(0m, s.m_Result[11].RemainPrincipal);
+
+			s = Loan(new CBalloon_Amortization()).Calc();
+			Assert.Equal(12, s.Payments);
+			Assert.Equal(888.49m, s.RegularPayment);
 			Assert.Equal(0m, s.m_Result[11].RemainPrincipal);
 		}
 
