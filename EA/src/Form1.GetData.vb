@@ -518,7 +518,7 @@ Partial Public Class Form1
             m_formFormQuick.tmp_Quick_Amortization.Regular_Payment = CDec(ds.Tables("Quick").Rows(0)("Regular_Payment"))
             ' Columns are matched by the names spelled here. Quick uses Unkonw and Quick1 uses
             ' Unknow, and each must match the file exactly.
-            m_formFormQuick.tmp_Quick_Amortization.Unkonw = CInt(ds.Tables("Quick").Rows(0)("Unkonw"))
+            m_formFormQuick.tmp_Quick_Amortization.Unknown = CInt(ds.Tables("Quick").Rows(0)("Unkonw"))
 
             ' Quick1 is read without a row check, unlike the summary tables of the other
             ' calculators, so an empty Quick1 fails the load here.

@@ -920,7 +920,7 @@ VariablePrincipal_Cancel:
 		a_Data15(11) = Me.m_formFormQuick.tmp_Quick_Amortization.PrepareBy
 		a_Data15(12) = Me.m_formFormQuick.tmp_Quick_Amortization.PrincipalAmount
 		a_Data15(13) = Me.m_formFormQuick.tmp_Quick_Amortization.Regular_Payment
-		a_Data15(14) = Me.m_formFormQuick.tmp_Quick_Amortization.Unkonw
+		a_Data15(14) = Me.m_formFormQuick.tmp_Quick_Amortization.Unknown
 
 		t_Quick.Rows.Add(a_Data15)
 

@@ -103,7 +103,7 @@ Public Class FormQuick
         a_Loan.DurationType = m_DurationType
         a_Loan.NumYearofLoan = CUInt(m_Duration)
         a_Loan.Regular_Payment = m_Payment
-        a_Loan.Unkonw = m_Unknow
+        a_Loan.Unknown = m_Unknow
         PutCompany(a_Loan)
         a_Loan.CalcQ(m_Unknow)
         Select Case m_Unknow

@@ -132,16 +132,16 @@ namespace VelleDex
 			}
 
 
-			// Despite its name, this is the rate per period, for example 12 divided by 12 gives 1
-			// per period. It is used as a plain fraction, with no division by 100.
-			double rateperyear=(double)AnnualInterestRate / NumPaymentperYear;
+			// The rate per period, for example 12 divided by 12 gives 1 per period. It is used as a
+			// plain fraction, with no division by 100.
+			double ratePerPeriod=(double)AnnualInterestRate / NumPaymentperYear;
 			
 			if(KnowType==0)
 			{
 				// The instalment is worked out over the full payment count on the net amount
 				// financed. The balloon comes from stopping that schedule early after
 				// BalloonPayments rows.
-				regPayment=CalcP((int)nPayments , rateperyear, PrincipalAmount-AdditionLoanCharges-PrepaidInterest);
+				regPayment=CalcP((int)nPayments , ratePerPeriod, PrincipalAmount-AdditionLoanCharges-PrepaidInterest);
 			}
 			else
 			{
@@ -215,7 +215,7 @@ namespace VelleDex
 				{
 					result.m_Result[i].Principal = result.m_Result[i-1].RemainPrincipal;
 				}
-				result.m_Result[i].Interest = Math.Round((decimal)((double)result.m_Result[i].Principal * rateperyear) , 2);
+				result.m_Result[i].Interest = Math.Round((decimal)((double)result.m_Result[i].Principal * ratePerPeriod) , 2);
 				
 				// When the instalment is smaller than the interest, only the instalment is booked
 				// as interest paid, and the unpaid part builds up in RemainInterest.

@@ -34,13 +34,13 @@ namespace VelleDex
 				m_Result[i].ClearFlag(false); 
 			}
 		}
-		public bool ReCalculate(int methed)
+		public bool ReCalculate(int method)
 		{
 			int i;
 			// Net amount financed: the principal minus the additional loan charges and the prepaid
 			// interest.
 			m_Result[0].Principal = m_PrincipalAmount - AdditionLoanCharges - PrepaidInterest;
-			switch(methed)
+			switch(method)
 			{
 				case 0:
 					// Interest per instalment is the annual rate divided by payments per year,
@@ -69,7 +69,7 @@ namespace VelleDex
 			{
 				
 				m_Result[i].Date = m_Result[i-1].Date;
-				switch(methed)
+				switch(method)
 				{
 					case 0:
 						// Most dates are taken from the first date plus i periods rather than from
@@ -182,34 +182,34 @@ namespace VelleDex
 			Payments = (int)NumPaymentPerYear*m_LoanofYear;
 			if(finterest)
 			{
-				decimal ssinterest1 = m_Result[i].InterestRate;
-				double px1 =1.0;
-				double qq1 = (double)m_Result[i].InterestRate/(double)NumPaymentPerYear;
+				decimal rate = m_Result[i].InterestRate;
+				double compound =1.0;
+				double periodRate = (double)m_Result[i].InterestRate/(double)NumPaymentPerYear;
 				for (i=posi;i<Payments;i++)
 				{
-					 px1 =px1*(qq1+1);
+					 compound =compound*(periodRate+1);
 				}
 				// Level-payment formula from instalment posi onward: Principal * q * (1+q)^n /
 				// ((1+q)^n - 1), where q is the rate per instalment and n is the number of
 				// instalments left. For example, 1000 at 0.12 with 12 payments a year gives q =
 				// 0.01, n = 12, (1.01)^12 ≈ 1.1268 and a payment of about 88.85. At a zero rate the
 				// principal is shared out over the instalments left.
-				decimal sres1 = qq1 == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * qq1 *(px1 /(px1-1.0)));
+				decimal levelPayment = periodRate == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * periodRate *(compound /(compound-1.0)));
 				for (i=posi;i<Payments;i++)
 				{
-					m_Result[i].Payment = decimal.Round(sres1,2);
-					m_Result[i].InterestRate = ssinterest1;
+					m_Result[i].Payment = decimal.Round(levelPayment,2);
+					m_Result[i].InterestRate = rate;
 				}
 			}
 
 			// Read after the finterest block, so a payment recomputed there is the one copied
 			// forward.
-			decimal pmmm11 = m_Result[posi].Payment;
+			decimal payment = m_Result[posi].Payment;
 			if(fpayment)
 			{
 				for (i=posi;i<Payments;i++)
 				{
-					m_Result[i].Payment = pmmm11;
+					m_Result[i].Payment = payment;
 				}
 			}
 			
@@ -291,27 +291,27 @@ namespace VelleDex
             }
             if (finterest)
             {
-                decimal ssinterest1 = m_Result[i].InterestRate;
-                double px1 = 1.0;
-                double qq1 = (double)m_Result[i].InterestRate / (double)NumPaymentPerYear;
+                decimal rate = m_Result[i].InterestRate;
+                double compound = 1.0;
+                double periodRate = (double)m_Result[i].InterestRate / (double)NumPaymentPerYear;
                 for (i = posi; i < Payments; i++)
                 {
-                    px1 = px1 * (qq1 + 1);
+                    compound = compound * (periodRate + 1);
                 }
-                decimal sres1 = qq1 == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * qq1 * (px1 / (px1 - 1.0)));
+                decimal levelPayment = periodRate == 0 ? m_Result[posi].Principal / (Payments - posi) : (decimal)((double)m_Result[posi].Principal * periodRate * (compound / (compound - 1.0)));
                 for (i = posi; i < Payments; i++)
                 {
-                    m_Result[i].Payment = decimal.Round(sres1, 2);
-                    m_Result[i].InterestRate = ssinterest1;
+                    m_Result[i].Payment = decimal.Round(levelPayment, 2);
+                    m_Result[i].InterestRate = rate;
                 }
             }
 
-            decimal pmmm11 = m_Result[posi].Payment;
+            decimal payment = m_Result[posi].Payment;
             if (fpayment)
             {
                 for (i = posi; i < Payments; i++)
                 {
-                    m_Result[i].Payment = pmmm11;
+                    m_Result[i].Payment = payment;
                 }
             }
             
@@ -391,23 +391,23 @@ namespace VelleDex
             Payments = p_payments;
             if(finterest)
             {
-                decimal ssinterest1 = m_Result[i].InterestRate;
-                double qq1 = (double)m_Result[i].InterestRate / (double)NumPaymentPerYear;
+                decimal rate = m_Result[i].InterestRate;
+                double periodRate = (double)m_Result[i].InterestRate / (double)NumPaymentPerYear;
                 // For example, 1000 at 0.12 with 12 payments a year gives 10.00 per instalment.
-                decimal sres1 = (decimal)((double)m_Result[posi].Principal * qq1);
+                decimal interestPayment = (decimal)((double)m_Result[posi].Principal * periodRate);
                 for (i = posi; i < Payments; i++)
                 {
-                    m_Result[i].Payment = decimal.Round(sres1, 2);
-                    m_Result[i].InterestRate = ssinterest1;
+                    m_Result[i].Payment = decimal.Round(interestPayment, 2);
+                    m_Result[i].InterestRate = rate;
                 }
             }
 
-            decimal pmmm11 = m_Result[posi].Payment;
+            decimal payment = m_Result[posi].Payment;
             if(fpayment)
             {
                 for (i=posi;i<Payments;i++)
                 {
-                    m_Result[i].Payment = pmmm11;
+                    m_Result[i].Payment = payment;
                 }
             }
 			

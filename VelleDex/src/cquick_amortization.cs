@@ -17,7 +17,7 @@ namespace VelleDex
             : base()
         {
         }
-        public int Unkonw
+        public int Unknown
         {
             get
             {
@@ -46,34 +46,34 @@ namespace VelleDex
             // Number of payments from the duration type: 0 multiplies payments per year by years,
             // 1 is a term in months, and 2 takes NumYearofLoan as the count itself. Any other type
             // gives 0.
-            int m_Payments = 0;
+            int payments = 0;
             switch (DurationType)
             {
                 case 0:
-                    m_Payments = (int)(NumPaymentperYear * NumYearofLoan);
+                    payments = (int)(NumPaymentperYear * NumYearofLoan);
                     break;
                 case 1:
                     // A term in months: payments per year times months / 12, a part payment
                     // counting as one.
-                    m_Payments = (int)((NumPaymentperYear * NumYearofLoan + 11) / 12);
+                    payments = (int)((NumPaymentperYear * NumYearofLoan + 11) / 12);
                     break;
                 case 2:
-                    m_Payments = (int)NumYearofLoan;
+                    payments = (int)NumYearofLoan;
                     break;
             }
-            return (m_Payments);
+            return (payments);
         }
         /// <summary>
         /// The argument, not the field, picks the unknown. A value outside 0 to 3 changes nothing.
         /// Always returns true; failures are reported by message box and a zero result.
         /// </summary>
-        public bool CalcQ(int m_Unknow)
+        public bool CalcQ(int unknown)
         {
             decimal mPrincipal = 0.00M;
             double mRate = 0;
             int mN = 0;
             decimal mpayment = 0.00M;
-            switch (m_Unknow)
+            switch (unknown)
             {
                 case 0:
                     //principal amount
@@ -298,7 +298,7 @@ namespace VelleDex
             // zero rate the principal is shared out over the payments.
             if (temp > 1)
             {
-                m_Payment = (decimal)(double)(((double)(m_Principal)) * m_Rate * temp / (temp - 1.0));
+                m_Payment = (decimal)((double)m_Principal * m_Rate * temp / (temp - 1.0));
                 m_Payment = decimal.Round(m_Payment, 2);
             }
             else if (m_Rate == 0 && m_N > 0)
@@ -312,7 +312,7 @@ namespace VelleDex
             }
             // A payment within half a cent of the one-period interest P i would barely reduce the
             // balance, so it is cleared to zero.
-            if ((System.Math.Abs(m_Payment - (((decimal)m_Principal) * (decimal)m_Rate))) < (decimal)0.005)
+            if ((System.Math.Abs(m_Payment - (m_Principal * (decimal)m_Rate))) < (decimal)0.005)
             {
                 m_Payment = (decimal)0.00;
                 System.Windows.Forms.MessageBox.Show("Too big annual rate", "Error");
@@ -324,7 +324,6 @@ namespace VelleDex
             // never falls, and in that case the term is returned as 9999.
             decimal temp = ((decimal)(m_Rate * (double)m_Principal));
             temp = decimal.Round(temp, 2);
-            decimal mtemp2;
             if (temp >= m_Payment)
             {
                 System.Windows.Forms.MessageBox.Show("Amount of payment per period must be >"
@@ -341,8 +340,7 @@ namespace VelleDex
                 {
                     temp = ((decimal)(m_Rate * (double)m_Principal));
                     temp = decimal.Round(temp, 2);
-                    mtemp2 = (m_Payment - temp);
-                    m_Principal -= mtemp2;
+                    m_Principal -= m_Payment - temp;
                     if ((m_N++) >= 9999)
                         break;
                 }

@@ -120,7 +120,6 @@ namespace VelleDex
         /// </summary>
         protected internal decimal CalcP(int payments, double pmRate, decimal pamount)
         {
-            decimal temp2;  //regular payment
             if (pmRate == 0)
             {
                 return pamount / payments;
@@ -132,18 +131,17 @@ namespace VelleDex
                 x *= (1.0 + pmRate);
             }
             //Calculate Payment Of Loan
-            temp2 = (decimal)((double)pamount * pmRate * (x / (x - 1.0)));
-            return temp2;
+            return (decimal)((double)pamount * pmRate * (x / (x - 1.0)));
         }
         public virtual CSchedule Calc()
         {
-            CSchedule result = new CSchedule((uint)(m_NumPaymentperYear * m_NumYearofLoan));
+            CSchedule result = new CSchedule(m_NumPaymentperYear * m_NumYearofLoan);
             // The payment is worked out on the net amount: 10000 less 200 of charges and 100 of
             // prepaid interest is 9700. The schedule still records the gross amount.
-            decimal temp2 = m_PrincipalAmount - m_AdditionLoanCharges - m_PrepaidInterest;//Calculate the net of Principal Amount
+            decimal netAmount = m_PrincipalAmount - m_AdditionLoanCharges - m_PrepaidInterest;//Calculate the net of Principal Amount
             // The payment count is checked before any division or indexing. On error a message is
             // shown and null is returned, so callers must test for null.
-            if (((uint)(m_NumPaymentperYear * m_NumYearofLoan) == 0))
+            if (m_NumPaymentperYear * m_NumYearofLoan == 0)
             {
                 System.Windows.Forms.MessageBox.Show("Number of Payments must bigger than 0", "Error");
                 return null;
@@ -165,7 +163,7 @@ namespace VelleDex
                 x *= (1.0 + r);
             }
             //Calculate Payment Of Loan; at a zero rate the net amount is shared out over the payments
-            pmt_amount = r == 0 ? temp2 / (m_NumPaymentperYear * m_NumYearofLoan) : (decimal)((double)(temp2) * r * (x / (x - 1.0)));
+            pmt_amount = r == 0 ? netAmount / (m_NumPaymentperYear * m_NumYearofLoan) : (decimal)((double)netAmount * r * (x / (x - 1.0)));
             //fill properties
             result.Duration = m_NumYearofLoan;
             result.FinalPayment = -1;
