@@ -640,10 +640,10 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Its Handles clause binds this to Start &gt; Regular Amortization, not to the Print submenu
-    ''' item named MenuItem12. m_formregular must be assigned before that menu item is used.
+    ''' Start &gt; Regular Amortization. m_formregular must be assigned before that menu item is
+    ''' used.
     ''' </summary>
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_Start_Regular.Click
+    Private Sub MenuItem_Start_Regular_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_Start_Regular.Click
         ' Any result other than OK clears the form's Changed flag, so a cancelled edit is not
         ' treated as pending.
         If m_formregular.ShowDialog() <> Windows.Forms.DialogResult.OK Then
@@ -655,10 +655,10 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Its Handles clause binds this to Start &gt; Balloon Payment. As with the regular form, any
-    ''' result other than OK clears Changed.
+    ''' Start &gt; Balloon Payment. As with the regular form, any result other than OK clears
+    ''' Changed.
     ''' </summary>
-    Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_Start_Balloon.Click
+    Private Sub MenuItem_Start_Balloon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_Start_Balloon.Click
         If m_formballoon.ShowDialog() <> Windows.Forms.DialogResult.OK Then
             m_formballoon.Changed = False
         End If

@@ -26,33 +26,32 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FileOpen(ByVal fileName As String)
-        Dim i As Boolean = False
-        ' Each of the seven schedule forms is cast to Form3, so each must derive from it or this
-        ' throws InvalidCastException. One modified form is enough to raise the save prompt.
-        If CType(m_formregular, Form3).m_Modify Then
-            i = True
+        Dim modified As Boolean = False
+        ' One modified form is enough to raise the save prompt.
+        If m_formregular.m_Modify Then
+            modified = True
         End If
-        If CType(m_formballoon, Form3).m_Modify Then
-            i = True
-        End If
-
-        If CType(m_formBiweek, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormQuick, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormVariablePrincipalPayment, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormExtraPrincipalPayment, Form3).m_Modify Then
-            i = True
+        If m_formballoon.m_Modify Then
+            modified = True
         End If
 
-        If CType(m_formInterestOnly, Form3).m_Modify Then
-            i = True
+        If m_formBiweek.m_Modify Then
+            modified = True
         End If
-        If i Then
+        If m_formFormQuick.m_Modify Then
+            modified = True
+        End If
+        If m_formFormVariablePrincipalPayment.m_Modify Then
+            modified = True
+        End If
+        If m_formFormExtraPrincipalPayment.m_Modify Then
+            modified = True
+        End If
+
+        If m_formInterestOnly.m_Modify Then
+            modified = True
+        End If
+        If modified Then
             Select Case MessageBox.Show("Do you want to save the changes?", "Warning", MessageBoxButtons.YesNoCancel)
                 Case DialogResult.Yes
                     ' If the save fails or its dialog is cancelled, stop here so the unsaved data
@@ -80,31 +79,31 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
-        Dim i As Boolean = False
-        If CType(m_formregular, Form3).m_Modify Then
-            i = True
+        Dim modified As Boolean = False
+        If m_formregular.m_Modify Then
+            modified = True
         End If
-        If CType(m_formballoon, Form3).m_Modify Then
-            i = True
-        End If
-
-        If CType(m_formBiweek, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormQuick, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormVariablePrincipalPayment, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormExtraPrincipalPayment, Form3).m_Modify Then
-            i = True
+        If m_formballoon.m_Modify Then
+            modified = True
         End If
 
-        If CType(m_formInterestOnly, Form3).m_Modify Then
-            i = True
+        If m_formBiweek.m_Modify Then
+            modified = True
         End If
-        If i Then
+        If m_formFormQuick.m_Modify Then
+            modified = True
+        End If
+        If m_formFormVariablePrincipalPayment.m_Modify Then
+            modified = True
+        End If
+        If m_formFormExtraPrincipalPayment.m_Modify Then
+            modified = True
+        End If
+
+        If m_formInterestOnly.m_Modify Then
+            modified = True
+        End If
+        If modified Then
             Select Case MessageBox.Show("Do you want to save the changes?", "Warning", MessageBoxButtons.YesNoCancel)
                 Case DialogResult.Yes
                     ' The open is abandoned when saving fails or the Save As dialog is cancelled.
@@ -138,13 +137,12 @@ Partial Public Class Form1
         If m_FileName Is Nothing Then
         ElseIf m_FileName.Length = 0 Then
         Else
-            SaveFileDialog1.FileName = CStr(m_FileName)
+            SaveFileDialog1.FileName = m_FileName
         End If
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
-            Dim szfile As String = SaveFileDialog1.FileName
             Try
-                Return SaveData(szfile)
+                Return SaveData(SaveFileDialog1.FileName)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -158,32 +156,32 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
-        Dim i As Boolean = False
-        If CType(m_formregular, Form3).m_Modify Then
-            i = True
+        Dim modified As Boolean = False
+        If m_formregular.m_Modify Then
+            modified = True
         End If
-        If CType(m_formballoon, Form3).m_Modify Then
-            i = True
-        End If
-
-        If CType(m_formBiweek, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormQuick, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormVariablePrincipalPayment, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormExtraPrincipalPayment, Form3).m_Modify Then
-            i = True
+        If m_formballoon.m_Modify Then
+            modified = True
         End If
 
-        If CType(m_formInterestOnly, Form3).m_Modify Then
-            i = True
+        If m_formBiweek.m_Modify Then
+            modified = True
+        End If
+        If m_formFormQuick.m_Modify Then
+            modified = True
+        End If
+        If m_formFormVariablePrincipalPayment.m_Modify Then
+            modified = True
+        End If
+        If m_formFormExtraPrincipalPayment.m_Modify Then
+            modified = True
         End If
 
-        If i Then
+        If m_formInterestOnly.m_Modify Then
+            modified = True
+        End If
+
+        If modified Then
             Select Case MessageBox.Show("Do you want to save the changes?", "Warning", MessageBoxButtons.YesNoCancel)
                 Case DialogResult.Yes
                     ' End terminates the process at once without raising FormClosing, so the save
@@ -379,7 +377,7 @@ Partial Public Class Form1
         If m_FileName Is Nothing Then Return SaveAs()
         If m_FileName.Length = 0 Then Return SaveAs()
         Try
-            Return SaveData(CStr(m_FileName))
+            Return SaveData(m_FileName)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -438,31 +436,31 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
-        Dim i As Boolean = False
-        If CType(m_formregular, Form3).m_Modify Then
-            i = True
+        Dim modified As Boolean = False
+        If m_formregular.m_Modify Then
+            modified = True
         End If
-        If CType(m_formballoon, Form3).m_Modify Then
-            i = True
-        End If
-
-        If CType(m_formBiweek, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormQuick, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormVariablePrincipalPayment, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormExtraPrincipalPayment, Form3).m_Modify Then
-            i = True
+        If m_formballoon.m_Modify Then
+            modified = True
         End If
 
-        If CType(m_formInterestOnly, Form3).m_Modify Then
-            i = True
+        If m_formBiweek.m_Modify Then
+            modified = True
         End If
-        If i Then
+        If m_formFormQuick.m_Modify Then
+            modified = True
+        End If
+        If m_formFormVariablePrincipalPayment.m_Modify Then
+            modified = True
+        End If
+        If m_formFormExtraPrincipalPayment.m_Modify Then
+            modified = True
+        End If
+
+        If m_formInterestOnly.m_Modify Then
+            modified = True
+        End If
+        If modified Then
             Select Case MessageBox.Show("Do you want to save the changes?", "Warning", MessageBoxButtons.YesNoCancel)
                 Case DialogResult.Yes
                     If Not FileSave() Then Exit Sub
@@ -500,31 +498,31 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim i As Boolean = False
-        If CType(m_formregular, Form3).m_Modify Then
-            i = True
+        Dim modified As Boolean = False
+        If m_formregular.m_Modify Then
+            modified = True
         End If
-        If CType(m_formballoon, Form3).m_Modify Then
-            i = True
-        End If
-
-        If CType(m_formBiweek, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormQuick, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormVariablePrincipalPayment, Form3).m_Modify Then
-            i = True
-        End If
-        If CType(m_formFormExtraPrincipalPayment, Form3).m_Modify Then
-            i = True
+        If m_formballoon.m_Modify Then
+            modified = True
         End If
 
-        If CType(m_formInterestOnly, Form3).m_Modify Then
-            i = True
+        If m_formBiweek.m_Modify Then
+            modified = True
         End If
-        If i Then
+        If m_formFormQuick.m_Modify Then
+            modified = True
+        End If
+        If m_formFormVariablePrincipalPayment.m_Modify Then
+            modified = True
+        End If
+        If m_formFormExtraPrincipalPayment.m_Modify Then
+            modified = True
+        End If
+
+        If m_formInterestOnly.m_Modify Then
+            modified = True
+        End If
+        If modified Then
             Select Case MessageBox.Show("Do you want to save the changes?", "Warning", MessageBoxButtons.YesNoCancel)
                 Case DialogResult.Yes
                     ' A failed or cancelled save cancels the close so the changes are not lost. No

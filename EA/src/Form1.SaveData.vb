@@ -30,7 +30,6 @@ Partial Public Class Form1
 		' i is a Short and drives every schedule loop below, so a schedule longer than 32,768
 		' entries raises an overflow.
 		Dim i As Short
-		Dim a_Data3() As Object
 
 		' Every table below is added to m_DataSet under a fixed name, and DataSet.Tables.Add
 		' throws on a name that is already present. Any tables from an earlier save must therefore
