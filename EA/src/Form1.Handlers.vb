@@ -128,7 +128,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Returns False when the user cancels the dialog or the file cannot be written, and callers
     ''' treat that as a reason to abort.
-    ''' The name is filled in only when a file name is already known.
+    ''' The name is filled in only when a file name is already known; the file written becomes
+    ''' the current one.
     ''' </summary>
     Private Function SaveAs() As Boolean
         SaveFileDialog1.Filter = "Easy Amortization files (*.EAW)|*.EAW|All files (*.*)|*.*"
@@ -142,7 +143,7 @@ Partial Public Class Form1
 
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             Try
-                Return SaveData(SaveFileDialog1.FileName)
+                If SaveData(SaveFileDialog1.FileName) Then m_FileName = SaveFileDialog1.FileName : Return True
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -478,7 +479,8 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Replaces all seven schedule forms with new instances, which discards every unsaved value.
+    ''' Replaces all seven schedule forms with new instances, which discards every unsaved value,
+    ''' and leaves no file name, so the next Save asks for one.
     ''' </summary>
     Sub NewFile()
         'Reset all data; the replaced forms are disposed, which frees their windows
@@ -492,6 +494,7 @@ Partial Public Class Form1
         m_formFormVariablePrincipalPayment = New FormVariablePrincipalPayment
         m_formFormExtraPrincipalPayment = New FormExtraPrincipalPayment
         m_formInterestOnly = New FormInterestOnly
+        m_FileName = Nothing
         ' This must run after the forms are created, because it writes Author into the new
         ' instances. Otherwise they keep the default value.
         SetAppActivation()

@@ -54,6 +54,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub SaveAfterNewAsksForANameAndSaveAfterSaveAsWritesTheFileItChose()
+        Dim a_Other As String = IO.Path.Combine(IO.Path.GetTempPath, "ea-other.EAW")
+        IO.File.Delete(a_Other)
+        Using a_Main As EA.Form1 = StartMainWindow()
+            CallHidden(a_Main, "SaveData", m_File)
+            CallHidden(a_Main, "GetData", m_File)
+            Dim a_Opened As String = IO.File.ReadAllText(m_File)
+            a_Main.MenuItem2.PerformClick()
+            Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
+            a_Main.SaveFileDialog1.FileName = a_Other
+            Assert.Single(CloseBoxes(Sub() a_Main.MenuItem4.PerformClick(), Sub(f) CType(f.AcceptButton, Button).PerformClick()))
+            Assert.Equal(a_Opened, IO.File.ReadAllText(m_File))
+
+            IO.File.Delete(a_Other)
+            Assert.Empty(CloseBoxes(Sub() a_Main.MenuItem4.PerformClick()))
+            Assert.True(IO.File.Exists(a_Other))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ASaveThatCannotBeWrittenSaysWhyAndKeepsTheChanges()
         Using a_Main As EA.Form1 = StartMainWindow()
             Dim a_Regular As EA.FormRegular = Calculated(Field(Of EA.FormRegular)(a_Main, "m_formregular"))
